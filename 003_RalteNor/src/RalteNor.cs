@@ -103,6 +103,10 @@ namespace RalteNor
         public virtual extern int TftpGetStatus([MarshalAs(UnmanagedType.Struct)] ref object pvarAction, [MarshalAs(UnmanagedType.Struct)] ref object pvarHost, [MarshalAs(UnmanagedType.Struct)] ref object pvarRemoteFile, [MarshalAs(UnmanagedType.Struct)] ref object pvarLocalFile, [MarshalAs(UnmanagedType.Struct)] ref object pvarStatus, [MarshalAs(UnmanagedType.Struct)] ref object pvarMode, [MarshalAs(UnmanagedType.Struct)] ref object pvarSize, [MarshalAs(UnmanagedType.Struct)] ref object pvarTime);
         [DispId(13), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         public virtual extern void TftpReset();
+        public virtual extern event _DSKTftpEvents_TftpCompletedEventHandler TftpCompleted;
+        public virtual extern event _DSKTftpEvents_TftpQueryCompletedEventHandler TftpQueryCompleted;
+        public virtual extern event _DSKTftpEvents_TftpProgressEventHandler TftpProgress;
+        public virtual extern event _DSKTftpEvents_TftpRetransmitEventHandler TftpRetransmit;
     }
 
     [ComVisible(false)]
