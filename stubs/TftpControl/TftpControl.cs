@@ -70,10 +70,15 @@ namespace TftpControl
             int size = 0, status;
             try
             {
-                using (FileStream file = action == 1 ? File.Create(local) : File.OpenRead(local))
+                using (Stream file = action == 1 ? new MemoryStream() : (Stream)File.OpenRead(local))
                 using (UdpClient udp = new UdpClient())
                 {
                     status = Exchange(udp, action, host, remote, file, ref size);
+                    if (status == 0 && action == 1)
+                    {
+                        // Only a whole file replaces the local one.
+                        File.WriteAllBytes(local, ((MemoryStream)file).ToArray());
+                    }
                 }
             }
             catch (Exception e) when (e is SocketException || e is InvalidOperationException)
@@ -96,7 +101,7 @@ namespace TftpControl
         /// data block on Get, the next data block for each ack on Put. After a time-out it sends
         /// the last packet again, at most resends times.
         /// </summary>
-        private int Exchange(UdpClient udp, short action, string host, string remote, FileStream file, ref int size)
+        private int Exchange(UdpClient udp, short action, string host, string remote, Stream file, ref int size)
         {
             IPEndPoint peer = null, server = new IPEndPoint(Dns.GetHostAddresses(host).First(a => a.AddressFamily == AddressFamily.InterNetwork), 69);
             udp.Client.ReceiveTimeout = timeout;
