@@ -153,6 +153,11 @@ namespace TftpControl
                         return 0;
                     }
                 }
+                else if (action == 1 && opcode == 3 && number == block)
+                {
+                    // The ack was lost, and the server sent its block again.
+                    udp.Send(packet, packet.Length, peer);
+                }
                 else if (action == 2 && opcode == 4 && number == block)
                 {
                     if (sent >= 0)
