@@ -20,7 +20,7 @@ namespace TftpControl
     [ComVisible(true), ProgId("RalteNor.PridaDex"), ClassInterface(ClassInterfaceType.None)]
     public class TftpControl : PridaDex
     {
-        public const int ServerErrorUndefined = 100, NoAnswer = 101, LocalFileError = 102;
+        private const int ServerErrorUndefined = 100, NoAnswer = 101, LocalFileError = 102;
         private const int DefaultTimeout = 1000, DefaultResends = 3, BlockSize = 512;
         private const short Octet = 1;
 
