@@ -35,32 +35,27 @@ namespace RalteNor
             }
         }
 
-        /// <summary>
-        /// The parameters are named a through h, but they line up one-to-one with the event's
-        /// nAction, strHost, strRemoteFile, strLocalFile, lStatus, nMode, lSize, lTime. Reordering
-        /// them would pass values into the wrong fields.
-        /// </summary>
-        public void TftpQueryCompleted(short a, string b, string c, string d, int e, short f, int g, int h)
+        public void TftpQueryCompleted(short nAction, string strHost, string strRemoteFile, string strLocalFile, int lStatus, short nMode, int lSize, int lTime)
         {
             if (this.m_TftpQueryCompletedDelegate != null)
             {
-                this.m_TftpQueryCompletedDelegate(a, b, c, d, e, f, g, h);
+                this.m_TftpQueryCompletedDelegate(nAction, strHost, strRemoteFile, strLocalFile, lStatus, nMode, lSize, lTime);
             }
         }
 
-        public void TftpProgress(short a, int b)
+        public void TftpProgress(short nPercentComplete, int nBytesTransferred)
         {
             if (this.m_TftpProgressDelegate != null)
             {
-                this.m_TftpProgressDelegate(a, b);
+                this.m_TftpProgressDelegate(nPercentComplete, nBytesTransferred);
             }
         }
 
-        public void TftpRetransmit(short a, int b, int c)
+        public void TftpRetransmit(short nOpCode, int lBlockIndex, int lBlockSize)
         {
             if (this.m_TftpRetransmitDelegate != null)
             {
-                this.m_TftpRetransmitDelegate(a, b, c);
+                this.m_TftpRetransmitDelegate(nOpCode, lBlockIndex, lBlockSize);
             }
         }
 
