@@ -2,7 +2,6 @@ namespace RalteNor
 {
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
-    using ComTypes = System.Runtime.InteropServices.ComTypes;
 
     /// <summary>
     /// Receives the control's dispatch events and forwards each to its delegate field. A null

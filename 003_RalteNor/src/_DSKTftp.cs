@@ -2,7 +2,6 @@ namespace RalteNor
 {
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
-    using ComTypes = System.Runtime.InteropServices.ComTypes;
 
     /// <summary>
     /// Dispatch-only interface, so calls are bound by DispId, not by vtable slot. The DispId values

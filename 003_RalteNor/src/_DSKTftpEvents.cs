@@ -2,7 +2,6 @@ namespace RalteNor
 {
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
-    using ComTypes = System.Runtime.InteropServices.ComTypes;
 
     /// <summary>
     /// Source interface for the control's events. Dispatch resolves each event by DispId, not by
