@@ -13,34 +13,18 @@ using System.Collections;
     private System.Runtime.InteropServices.ComTypes.IConnectionPoint            m_ConnectionPoint = null;
 
     /// <summary>
-    /// Looks up the connection point for the event interface whose IID is built below. It runs
+    /// Looks up the connection point for the event interface _DSKTftpEvents. It runs
     /// lazily on the first add and again after the last remove has released the connection. If
     /// FindConnectionPoint fails, interop throws; the helper list is then never created and
     /// m_ConnectionPoint stays null, so the next add tries again.
     /// </summary>
     private void Init()
     {
-      System.Guid iidEvent = new System.Guid(new byte[] {
-                                                              0x44,
-                                                              0xb3,
-                                                              0x2a,
-                                                              0x9e,
-                                                              0x92,
-                                                              0x40,
-                                                              0xe9,
-                                                              0x41,
-                                                              0xaa,
-                                                              0xf6,
-                                                              0xbd,
-                                                              0xf6,
-                                                              0xc1,
-                                                              0x67,
-                                                              0xe9,
-                                                              0xa6});
+      System.Guid iidEvent = typeof(_DSKTftpEvents).GUID;
       System.Runtime.InteropServices.ComTypes.IConnectionPoint cpTemp = null;
       m_ConnectionPointContainer.FindConnectionPoint(ref iidEvent, out cpTemp);
 
-      m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)cpTemp;
+      m_ConnectionPoint = cpTemp;
       m_aEventSinkHelpers = new ArrayList();
     }
 
