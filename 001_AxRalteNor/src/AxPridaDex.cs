@@ -50,7 +50,7 @@ namespace AxRalteNor {
         }
         
         private RalteNor._DSKTftp Control(string method) {
-            if ((this.ocx == null)) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException(method, System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             return this.ocx;
@@ -75,32 +75,32 @@ namespace AxRalteNor {
         
         protected override void AttachInterfaces() {
             try {
-                this.ocx = ((RalteNor._DSKTftp)(this.GetOcx()));
+                this.ocx = (RalteNor._DSKTftp)this.GetOcx();
             }
             catch (System.Exception) {
             }
         }
         
         internal void RaiseOnTftpCompleted(object sender, System.EventArgs e) {
-            if ((this.TftpCompleted != null)) {
+            if (this.TftpCompleted != null) {
                 this.TftpCompleted(sender, e);
             }
         }
         
         internal void RaiseOnTftpQueryCompleted(object sender, _DSKTftpEvents_TftpQueryCompletedEvent e) {
-            if ((this.TftpQueryCompleted != null)) {
+            if (this.TftpQueryCompleted != null) {
                 this.TftpQueryCompleted(sender, e);
             }
         }
         
         internal void RaiseOnTftpProgress(object sender, _DSKTftpEvents_TftpProgressEvent e) {
-            if ((this.TftpProgress != null)) {
+            if (this.TftpProgress != null) {
                 this.TftpProgress(sender, e);
             }
         }
         
         internal void RaiseOnTftpRetransmit(object sender, _DSKTftpEvents_TftpRetransmitEvent e) {
-            if ((this.TftpRetransmit != null)) {
+            if (this.TftpRetransmit != null) {
                 this.TftpRetransmit(sender, e);
             }
         }
