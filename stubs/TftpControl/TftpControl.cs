@@ -21,10 +21,9 @@ namespace TftpControl
     public class TftpControl : PridaDex
     {
         private const int ServerErrorUndefined = 100, NoAnswer = 101, LocalFileError = 102;
-        private const int DefaultTimeout = 1000, DefaultResends = 3, BlockSize = 512;
+        private const int Timeout = 1000, Resends = 3, BlockSize = 512;
         private const short Octet = 1;
 
-        private int timeout = DefaultTimeout, resends = DefaultResends;
         private object[] last;
 
         public event _DSKTftpEvents_TftpCompletedEventHandler TftpCompleted;
@@ -44,8 +43,7 @@ namespace TftpControl
 
         public void ResetTftpSettings()
         {
-            timeout = DefaultTimeout;
-            resends = DefaultResends;
+            // The stand-in's settings, the time-out and the resends, are fixed: they are always the defaults.
         }
 
         public int TftpGetStatus(ref object pvarAction, ref object pvarHost, ref object pvarRemoteFile, ref object pvarLocalFile, ref object pvarStatus, ref object pvarMode, ref object pvarSize, ref object pvarTime)
@@ -99,12 +97,12 @@ namespace TftpControl
         /// <summary>
         /// Sends the request, then answers each expected packet with the next one: an ack for each
         /// data block on Get, the next data block for each ack on Put. After a time-out it sends
-        /// the last packet again, at most resends times.
+        /// the last packet again, at most Resends times.
         /// </summary>
         private int Exchange(UdpClient udp, short action, string host, string remote, Stream file, ref int size)
         {
             IPEndPoint peer = null, server = new IPEndPoint(Dns.GetHostAddresses(host).First(a => a.AddressFamily == AddressFamily.InterNetwork), 69);
-            udp.Client.ReceiveTimeout = timeout;
+            udp.Client.ReceiveTimeout = Timeout;
             byte[] packet = Packet(action, 0, Encoding.ASCII.GetBytes(remote + "\0octet\0"), 0);
             udp.Send(packet, packet.Length, server);
             ushort block = 0;
@@ -119,7 +117,7 @@ namespace TftpControl
                 }
                 catch (SocketException)
                 {
-                    if (++tries > resends)
+                    if (++tries > Resends)
                     {
                         return NoAnswer;
                     }
